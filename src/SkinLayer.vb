@@ -126,15 +126,15 @@ Public Class SkinLayer
         ' This is set before MainForm is created.
         Func.frmRoot = Me
 
-
-        Dim frmMain As New MainForm
-        ' Passing Me makes MainForm owned, so it stays above the skin and closes with it.
-        frmMain.Show(Me)
-
         Dim lang As String = CultureInfo.CurrentCulture.TwoLetterISOLanguageName
         If lang Is Nothing Then
             MsgBox("none")
         End If
+        Func.bEnglish = (lang <> "ja")
+
+        Dim frmMain As New MainForm
+        ' Passing Me makes MainForm owned, so it stays above the skin and closes with it.
+        frmMain.Show(Me)
 
 
     End Sub
