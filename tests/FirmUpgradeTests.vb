@@ -34,6 +34,7 @@ Public Class FirmUpgradeTests
     <Fact>
     Public Sub SkinShowsMainFormInTheCulturesLanguageAndCloseEndsIt()
         Dim culture As CultureInfo = CultureInfo.CurrentCulture
+        Func.bEnglish = True
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("ja-JP")
         Try
             Dim frm As MainForm = ShowMainForm()
