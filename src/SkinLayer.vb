@@ -57,10 +57,10 @@ Public Class SkinLayer
 
             hOldBitmap = SelectObject(hMemdc, hBitmap)
             Dim blend As New BLENDFUNCTION
-            blend.BlendOp = 0
+            blend.BlendOp = AC_SRC_OVER
             blend.BlendFlags = 0
             blend.SourceConstantAlpha = 255
-            blend.AlphaFormat = 1
+            blend.AlphaFormat = AC_SRC_ALPHA
             AlphaBlend(hdcDest, 0, 0, imgBG.Width, imgBG.Height, hMemdc, 0, 0, imgBG.Width, imgBG.Height, blend)
         Finally
             ReleaseDC(IntPtr.Zero, hScrdc)
@@ -89,12 +89,12 @@ Public Class SkinLayer
             hOldBitmap = SelectObject(hMemdc, hBitmap)
 
             Dim blend As New BLENDFUNCTION
-            blend.BlendOp = 0
+            blend.BlendOp = AC_SRC_OVER
             blend.BlendFlags = 0
             blend.SourceConstantAlpha = 255
-            ' AlphaFormat 1 is AC_SRC_ALPHA, so the source's per-pixel alpha is used, and constant
+            ' AC_SRC_ALPHA makes the source's per-pixel alpha count, and constant
             ' alpha 255 leaves it unscaled.
-            blend.AlphaFormat = 1
+            blend.AlphaFormat = AC_SRC_ALPHA
 
 
             ' With ULW_ALPHA the bitmap's per-pixel alpha sets both the shape and the
